@@ -40,30 +40,32 @@ Public Class Form1
         ShowResult("OK")
     End Sub
 
+    ' Sets the address, then runs the command unless that failed.
+    Private Sub AtAddress(ByVal command As Action)
+        AVR_SetAddress(AddressUpDown.Value)
+        If comErr = 0 Then command()
+    End Sub
+
     Private Sub ReadEepromButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ReadEepromButton.Click
         Dim data As Byte
-        AVR_SetAddress(AddressUpDown.Value)
-        If comErr = 0 Then data = AVR_ReadEeprom()
+        AtAddress(Sub() data = AVR_ReadEeprom())
         If comErr = 0 Then ValueUpDown.Value = data
         ShowResult("OK")
     End Sub
 
     Private Sub WriteEepromButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles WriteEepromButton.Click
-        AVR_SetAddress(AddressUpDown.Value)
-        If comErr = 0 Then AVR_WriteEeprom(ValueUpDown.Value)
+        AtAddress(Sub() AVR_WriteEeprom(ValueUpDown.Value))
         ShowResult("OK")
     End Sub
 
     Private Sub ReadDataButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ReadDataButton.Click
         Dim data As String = ""
-        AVR_SetAddress(AddressUpDown.Value)
-        If comErr = 0 Then data = Avr_ReadData()
+        AtAddress(Sub() data = Avr_ReadData())
         ShowResult(data)
     End Sub
 
     Private Sub WriteDataButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles WriteDataButton.Click
-        AVR_SetAddress(AddressUpDown.Value)
-        If comErr = 0 Then AVR_WriteData(ValueUpDown.Value)
+        AtAddress(Sub() AVR_WriteData(ValueUpDown.Value))
         ShowResult("OK")
     End Sub
 

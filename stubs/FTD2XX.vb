@@ -57,13 +57,15 @@ Module FTD2XX
     End Function
 
     Public Function FT_SetRts(ByVal handle As UInteger) As FT_STATUS
-        If Check(handle) = FT_STATUS.FT_OK Then rts = True
-        Return Check(handle)
+        Dim status = Check(handle)
+        If status = FT_STATUS.FT_OK Then rts = True
+        Return status
     End Function
 
     Public Function FT_ClrRts(ByVal handle As UInteger) As FT_STATUS
-        If Check(handle) = FT_STATUS.FT_OK Then rts = False
-        Return Check(handle)
+        Dim status = Check(handle)
+        If status = FT_STATUS.FT_OK Then rts = False
+        Return status
     End Function
 
     ' The cable loops RTS back to CTS, bit 4 of the modem status.
