@@ -22,7 +22,6 @@ Module AVRcommand_mod
     '------------------------------------
     Public Sub AVR_FT_Connect()
         Dim ftStatus As FT_STATUS
-        Dim i As Integer
 
         ' Uses the first FTDI device (index 0) at 9600 baud, 8 data bits, 1 stop bit, even parity;
         ' the controller must use the same framing. ftConnectStatus becomes 1 only after all three
