@@ -53,53 +53,52 @@ Module ChartMod
             If CType(Form1.Ign2Rpm.Rpm.Item(Form1.NrIgnPointsMap2.Value), NumericUpDown).Value > maxRpm Then maxRpm = CUShort(CType(Form1.Ign2Rpm.Rpm.Item(Form1.NrIgnPointsMap2.Value), NumericUpDown).Value)
 
             ' Buffers have count + 2 entries: index 0 starts at 0 rpm, 1 to count are map points,
-            ' count + 1 ends 500 rpm past maxRpm. yAxsisBuf holds rpm bound to X; xAxsisBuf holds
-            ' angles bound to Y.
-            Dim xAxsisBuf(CInt(Form1.NrIgnPointsMap1.Value + 1)) As Decimal
-            Dim yAxsisBuf(CInt(Form1.NrIgnPointsMap1.Value + 1)) As UInt16
+            ' count + 1 ends 500 rpm past maxRpm.
+            Dim angleBuf(CInt(Form1.NrIgnPointsMap1.Value + 1)) As Decimal
+            Dim rpmBuf(CInt(Form1.NrIgnPointsMap1.Value + 1)) As UInt16
 
             ' The loop counter is a Byte, so the point count must not exceed 255.
             For i As Byte = 1 To CByte(Form1.NrIgnPointsMap1.Value)
-                yAxsisBuf(i) = CUShort(CType(Form1.Ign1Rpm.Rpm.Item(i), NumericUpDown).Value)
+                rpmBuf(i) = CUShort(CType(Form1.Ign1Rpm.Rpm.Item(i), NumericUpDown).Value)
             Next
-            yAxsisBuf(0) = 0
-            yAxsisBuf(CInt(Form1.NrIgnPointsMap1.Value + 1)) = maxRpm + 500
+            rpmBuf(0) = 0
+            rpmBuf(CInt(Form1.NrIgnPointsMap1.Value + 1)) = maxRpm + 500
 
-            Form1.ChartIgnMap.ChartAreas(0).AxisX.Minimum = yAxsisBuf(0)
+            Form1.ChartIgnMap.ChartAreas(0).AxisX.Minimum = rpmBuf(0)
             Form1.ChartIgnMap.ChartAreas(0).AxisX.Maximum = maxRpm + 500
 
             For i As Byte = 1 To CByte(Form1.NrIgnPointsMap1.Value)
-                xAxsisBuf(i) = CType(Form1.Ign1Angle.Angle.Item(i), NumericUpDown).Value
+                angleBuf(i) = CType(Form1.Ign1Angle.Angle.Item(i), NumericUpDown).Value
             Next
             ' The end points copy the first and last angle so the curve runs flat to both axis
             ' ends. Example: 1000, 3000, 5000 rpm at 10, 20, 30 with maxRpm 5000 give X 0, 1000,
             ' 3000, 5000, 5500 and Y 10, 10, 20, 30, 30.
-            xAxsisBuf(0) = xAxsisBuf(1)
-            xAxsisBuf(CInt(Form1.NrIgnPointsMap1.Value + 1)) = xAxsisBuf(CInt(Form1.NrIgnPointsMap1.Value))
+            angleBuf(0) = angleBuf(1)
+            angleBuf(CInt(Form1.NrIgnPointsMap1.Value + 1)) = angleBuf(CInt(Form1.NrIgnPointsMap1.Value))
 
-            Form1.ChartIgnMap.Series("Ign. Map #1").Points.DataBindXY(yAxsisBuf, xAxsisBuf)
+            Form1.ChartIgnMap.Series("Ign. Map #1").Points.DataBindXY(rpmBuf, angleBuf)
 
             ' Every entry 0 to count + 1 is rewritten below, so values kept by Preserve are never
             ' plotted.
-            ReDim Preserve yAxsisBuf(CInt(Form1.NrIgnPointsMap2.Value + 1))
-            ReDim Preserve xAxsisBuf(CInt(Form1.NrIgnPointsMap2.Value + 1))
+            ReDim Preserve rpmBuf(CInt(Form1.NrIgnPointsMap2.Value + 1))
+            ReDim Preserve angleBuf(CInt(Form1.NrIgnPointsMap2.Value + 1))
 
             For i As Byte = 1 To CByte(Form1.NrIgnPointsMap2.Value)
-                yAxsisBuf(i) = CUShort(CType(Form1.Ign2Rpm.Rpm.Item(i), NumericUpDown).Value)
+                rpmBuf(i) = CUShort(CType(Form1.Ign2Rpm.Rpm.Item(i), NumericUpDown).Value)
             Next
-            yAxsisBuf(0) = 0
-            yAxsisBuf(CInt(Form1.NrIgnPointsMap2.Value + 1)) = maxRpm + 500
+            rpmBuf(0) = 0
+            rpmBuf(CInt(Form1.NrIgnPointsMap2.Value + 1)) = maxRpm + 500
 
-            Form1.ChartIgnMap.ChartAreas(0).AxisX.Minimum = yAxsisBuf(0)
+            Form1.ChartIgnMap.ChartAreas(0).AxisX.Minimum = rpmBuf(0)
             Form1.ChartIgnMap.ChartAreas(0).AxisX.Maximum = maxRpm + 500
 
             For i As Byte = 1 To CByte(Form1.NrIgnPointsMap2.Value)
-                xAxsisBuf(i) = CType(Form1.Ign2Angle.Angle.Item(i), NumericUpDown).Value
+                angleBuf(i) = CType(Form1.Ign2Angle.Angle.Item(i), NumericUpDown).Value
             Next
-            xAxsisBuf(0) = xAxsisBuf(1)
-            xAxsisBuf(CInt(Form1.NrIgnPointsMap2.Value + 1)) = xAxsisBuf(CInt(Form1.NrIgnPointsMap2.Value))
+            angleBuf(0) = angleBuf(1)
+            angleBuf(CInt(Form1.NrIgnPointsMap2.Value + 1)) = angleBuf(CInt(Form1.NrIgnPointsMap2.Value))
 
-            Form1.ChartIgnMap.Series("Ign. Map #2").Points.DataBindXY(yAxsisBuf, xAxsisBuf)
+            Form1.ChartIgnMap.Series("Ign. Map #2").Points.DataBindXY(rpmBuf, angleBuf)
 
 
         Catch ex As Exception
